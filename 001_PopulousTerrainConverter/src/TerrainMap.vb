@@ -57,6 +57,11 @@ Public Class TerrainMap
 
     Public Obj() As Objects
 
+    Sub New(SelectedSize As Size)
+        MapSize = SelectedSize
+        ReDim heights(MapSize.Width * MapSize.Height)
+    End Sub
+
     Public Function StadicWater(Optional img As Bitmap = Nothing, Optional ignore_errors As Boolean = False) As Bitmap
         Try
             If IsNothing(img) Then

@@ -41,6 +41,7 @@ Public Class TerrainMap
 
     Sub New(SelectedSize As Size)
         MapSize = SelectedSize
+        ReDim heights(MapSize.Width * MapSize.Height)
     End Sub
 
     ''' <summary>
