@@ -85,7 +85,7 @@ Public Class TerrainConverterForm
 
         ' The relative path is resolved against the working directory. If the folder is missing,
         ' GetFiles throws and the form fails to load.
-        For Each fi As String In IO.Directory.GetFiles("textures\water")
+        For Each fi As String In IO.Directory.GetFiles("textures/water")
             ' This comparison is case-sensitive, so a texture named with ".BMP" is not listed.
             If (IO.Path.GetExtension(fi)) = ".bmp" Then ToolStripComboBox1.Items.Add(IO.Path.GetFileNameWithoutExtension(fi))
         Next
@@ -118,9 +118,9 @@ Public Class TerrainConverterForm
             If Map_loaded = True Then
                 ' The texture file is opened on every render, so a file removed after startup
                 ' makes this throw.
-                RenderBox.Image = m.GenerateColorMap(New Bitmap("textures\water\" & ToolStripComboBox1.SelectedItem.ToString & ".bmp"), False)
+                RenderBox.Image = m.GenerateColorMap(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp"), False)
             Else
-                RenderBox.Image = m.StadicWater(New Bitmap("textures\water\" & ToolStripComboBox1.SelectedItem.ToString & ".bmp"), False)
+                RenderBox.Image = m.StadicWater(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp"), False)
             End If
         End If
     End Sub
@@ -166,15 +166,15 @@ Public Class TerrainConverterForm
                             If Map_loaded = True Then
                                 ' The output takes the input's base name, so levl0001.dat becomes
                                 ' levl0001.bmp in the export folder.
-                                m.GenerateColorMap(Nothing, True).Save(str_outpath & "\" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
+                                m.GenerateColorMap(Nothing, True).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                             Else
-                                m.StadicWater(Nothing, True).Save(str_outpath & "\" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
+                                m.StadicWater(Nothing, True).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                             End If
                         Else
                             If Map_loaded = True Then
-                                m.GenerateColorMap(New Bitmap("textures\water\" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "\" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
+                                m.GenerateColorMap(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                             Else
-                                m.StadicWater(New Bitmap("textures\water\" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "\" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
+                                m.StadicWater(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                             End If
                         End If
                     End If
@@ -224,7 +224,7 @@ Public Class TerrainConverterForm
                 If (IO.Path.GetExtension(fi)).ToLower = ".bmp" Then
                     If m.Load(fi, TerrainMap.MapType.BITMAP, True) = True Then
                         ' The last argument is False, so this is not the object-deleting save.
-                        m.Save(str_outpath & "\" & IO.Path.GetFileNameWithoutExtension(fi) & ".dat", TerrainMap.MapType.Dat, True, False)
+                        m.Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".dat", TerrainMap.MapType.Dat, True, False)
                     End If
                 End If
             Next
