@@ -1,0 +1,15 @@
+Namespace Global.Populous_Image_2_DAT
+    Public Class Image2DatTests
+        Private ReadOnly folder As String = Level.NewFolder()
+        Private ReadOnly m As New TerrainMap(New Size(128 * 1, 128 * 1))
+
+        <Fact>
+        Public Sub OpenDatShowsLandOverWater()
+            m.Load(Level.Write(Path.Combine(folder, "levl0001.dat"), AddressOf Level.Island), TerrainMap.MapType.DAT)
+            Dim preview = m.GenerateColorMap()
+            Assert.Equal(Color.FromArgb(0, 255 - 480 \ 4, 0).ToArgb(), preview.GetPixel(60, 70).ToArgb())
+            Assert.Equal(0, preview.GetPixel(5, 5).G)
+            Assert.InRange(preview.GetPixel(5, 5).B, 100, 254)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,37 @@
+''' <summary>
+''' Levels made for the tests: 128 x 128 little-endian heights, x outer and y inner, then the rest.
+''' </summary>
+Module Level
+    ''' <summary>
+    ''' Water all round, with a block of land whose height rises by 4 with x, from 400 to 556.
+    ''' </summary>
+    Function Island(x As Integer, y As Integer) As Integer
+        If x >= 40 And x < 80 And y >= 50 And y < 90 Then Return 400 + 4 * (x - 40)
+        Return 0
+    End Function
+
+    Function NewFolder() As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+    End Function
+
+    ''' <summary>
+    ''' Writes a level whose rest is restLength bytes of 7, so that a test can tell it from a fill.
+    ''' </summary>
+    Function Write(filepath As String, height As Func(Of Integer, Integer, Integer), Optional restLength As Integer = 0) As String
+        Using w As New BinaryWriter(File.Create(filepath))
+            For x = 0 To 127
+                For y = 0 To 127
+                    w.Write(CUShort(height(x, y)))
+                Next
+            Next
+            For i = 1 To restLength
+                w.Write(CByte(7))
+            Next
+        End Using
+        Return filepath
+    End Function
+
+    Function Heights(filepath As String) As Byte()
+        Return File.ReadAllBytes(filepath).Take(32768).ToArray()
+    End Function
+End Module
