@@ -163,19 +163,11 @@ Public Class TerrainConverterForm
                     ' A file whose Load returns False is skipped silently.
                     If m.Load(fi, TerrainMap.MapType.Dat, True) = True Then
                         If ToolStripComboBox1.SelectedItem = "Stadic Water" Or ToolStripComboBox1.SelectedItem = Nothing Then
-                            If Map_loaded = True Then
-                                ' The output takes the input's base name, so levl0001.dat becomes
-                                ' levl0001.bmp in the export folder.
-                                m.GenerateColorMap(Nothing, True).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
-                            Else
-                                m.StadicWater(Nothing, True).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
-                            End If
+                            ' The output takes the input's base name, so levl0001.dat becomes
+                            ' levl0001.bmp in the export folder.
+                            m.GenerateColorMap(Nothing, True).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                         Else
-                            If Map_loaded = True Then
-                                m.GenerateColorMap(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
-                            Else
-                                m.StadicWater(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
-                            End If
+                            m.GenerateColorMap(New Bitmap("textures/water/" & ToolStripComboBox1.SelectedItem.ToString & ".bmp", True), False).Save(str_outpath & "/" & IO.Path.GetFileNameWithoutExtension(fi) & ".bmp")
                         End If
                     End If
                 End If
