@@ -187,7 +187,8 @@ Public Class TerrainMap
         If filetypep = MapType.DAT Then
             ' FileMode.Open needs an existing file and does not truncate it, so an existing level
             ' keeps its bytes past the height data.
-            If My.Computer.FileSystem.FileExists(filepath) = False Then IO.File.Create(filepath).Dispose()
+            Dim StadicDat As Boolean = My.Computer.FileSystem.FileExists(filepath)
+            If StadicDat = False Then IO.File.Create(filepath).Dispose()
 
             Dim fsx As New IO.BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
 
@@ -206,7 +207,7 @@ Public Class TerrainMap
                 Next
             Next
 
-            If My.Computer.FileSystem.FileExists(filepath) = False Then
+            If StadicDat = False Then
                 Do Until fsx.BaseStream.Position >= &HFFFF
                     fsx.Write(CInt(0))
                 Loop
