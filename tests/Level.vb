@@ -10,6 +10,14 @@ Module Level
         Return 0
     End Function
 
+    ''' <summary>
+    ''' The island with a peak of 2000 at (100, 100), too high for a bitmap to hold.
+    ''' </summary>
+    Function Peak(x As Integer, y As Integer) As Integer
+        If x = 100 And y = 100 Then Return 2000
+        Return Island(x, y)
+    End Function
+
     Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     End Function
