@@ -11,9 +11,7 @@ Namespace Global.Populous_Image_2_DAT
         Public Sub OpenDatShowsLandOverWater()
             m.Load(Island(), TerrainMap.MapType.DAT)
             Dim preview = m.GenerateColorMap()
-            Assert.Equal(Color.FromArgb(0, 255 - 480 \ 4, 0).ToArgb(), preview.GetPixel(60, 70).ToArgb())
-            Assert.Equal(0, preview.GetPixel(5, 5).G)
-            Assert.InRange(preview.GetPixel(5, 5).B, 100, 254)
+            Level.AssertLandOverRandomWater(preview)
         End Sub
 
         <Fact>

@@ -18,6 +18,15 @@ Module Level
         Return Island(x, y)
     End Function
 
+    ''' <summary>
+    ''' The island's preview: green 255 - 480 \ 4 at (60, 70), and random blue water at (5, 5).
+    ''' </summary>
+    Sub AssertLandOverRandomWater(preview As Bitmap)
+        Assert.Equal(Color.FromArgb(0, 255 - 480 \ 4, 0).ToArgb(), preview.GetPixel(60, 70).ToArgb())
+        Assert.Equal(0, preview.GetPixel(5, 5).G)
+        Assert.InRange(preview.GetPixel(5, 5).B, 100, 254)
+    End Sub
+
     Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     End Function
