@@ -16,30 +16,28 @@ Namespace Global.Populous_Image_2_DAT
 
         <Fact>
         Public Sub SaveDatFillsOnlyANewLevel()
-            m.Load(Island(), TerrainMap.MapType.DAT)
+            Dim source = Island()
+            m.Load(source, TerrainMap.MapType.DAT)
             Dim created = Path.Combine(folder, "levl0002.dat")
             Dim existing = Level.Write(Path.Combine(folder, "levl0003.dat"), Function(x, y) 0, 100)
 
             m.Save(created, TerrainMap.MapType.DAT)
             m.Save(existing, TerrainMap.MapType.DAT)
 
-            Assert.Equal(&H2EE88, New FileInfo(created).Length)
-            Assert.All(File.ReadAllBytes(created).Skip(32768), Sub(b) Assert.Equal(0, b))
-            Assert.Equal(Level.Heights(Island()), Level.Heights(created))
-            Assert.Equal(Level.Heights(Island()), Level.Heights(existing))
-            Assert.All(File.ReadAllBytes(existing).Skip(32768), Sub(b) Assert.Equal(7, b))
+            Level.AssertFilledAndKept(source, created, &H2EE88, existing)
         End Sub
 
         <Fact>
         Public Sub CsvSavedIsOpenedAgain()
             Dim csv = Path.Combine(folder, "levl0001.csv")
-            m.Load(Island(), TerrainMap.MapType.DAT)
+            Dim source = Island()
+            m.Load(source, TerrainMap.MapType.DAT)
             m.Save(csv, TerrainMap.MapType.CSV)
 
             Dim opened As New TerrainMap(New Size(128 * 1, 128 * 1))
             opened.Load(csv, TerrainMap.MapType.CSV)
             opened.Save(Path.Combine(folder, "fromcsv.dat"), TerrainMap.MapType.DAT)
-            Assert.Equal(Level.Heights(Island()), Level.Heights(Path.Combine(folder, "fromcsv.dat")))
+            Assert.Equal(Level.Heights(source), Level.Heights(Path.Combine(folder, "fromcsv.dat")))
         End Sub
 
         <Fact>

@@ -27,6 +27,18 @@ Module Level
         Assert.InRange(preview.GetPixel(5, 5).B, 100, 254)
     End Sub
 
+    ''' <summary>
+    ''' After a Save of source's heights: the new file has them and zeros up to createdLength, and
+    ''' the existing one has them and still its rest of 7s.
+    ''' </summary>
+    Sub AssertFilledAndKept(source As String, created As String, createdLength As Long, existing As String)
+        Assert.Equal(createdLength, New FileInfo(created).Length)
+        Assert.All(File.ReadAllBytes(created).Skip(32768), Sub(b) Assert.Equal(0, b))
+        Assert.Equal(Level.Heights(source), Level.Heights(created))
+        Assert.Equal(Level.Heights(source), Level.Heights(existing))
+        Assert.All(File.ReadAllBytes(existing).Skip(32768), Sub(b) Assert.Equal(7, b))
+    End Sub
+
     Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     End Function

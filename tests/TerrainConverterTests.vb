@@ -16,18 +16,15 @@ Namespace Global.Populous_Terrain_Converter
 
         <Fact>
         Public Sub SaveDatFillsANewLevelAndKeepsTheRestOfAnExistingOne()
-            m.Load(Island(), TerrainMap.MapType.Dat, False)
+            Dim source = Island()
+            m.Load(source, TerrainMap.MapType.Dat, False)
             Dim created = Path.Combine(folder, "levl0002.dat")
             Dim existing = Level.Write(Path.Combine(folder, "levl0003.dat"), Function(x, y) 0, 100)
 
             Assert.True(m.Save(created, TerrainMap.MapType.Dat, False, False))
             Assert.True(m.Save(existing, TerrainMap.MapType.Dat, False, False))
 
-            Assert.Equal(192137, New FileInfo(created).Length)
-            Assert.All(File.ReadAllBytes(created).Skip(32768), Sub(b) Assert.Equal(0, b))
-            Assert.Equal(Level.Heights(Island()), Level.Heights(created))
-            Assert.Equal(Level.Heights(Island()), Level.Heights(existing))
-            Assert.All(File.ReadAllBytes(existing).Skip(32768), Sub(b) Assert.Equal(7, b))
+            Level.AssertFilledAndKept(source, created, 192137, existing)
         End Sub
 
         <Fact>
@@ -45,13 +42,14 @@ Namespace Global.Populous_Terrain_Converter
         <Fact>
         Public Sub CsvSavedIsOpenedAgain()
             Dim csv = Path.Combine(folder, "levl0001.csv")
-            m.Load(Island(), TerrainMap.MapType.Dat, False)
+            Dim source = Island()
+            m.Load(source, TerrainMap.MapType.Dat, False)
             Assert.True(m.Save(csv, TerrainMap.MapType.CSV, False, False))
 
             Dim opened As New TerrainMap(New Size(128, 128))
             Assert.True(opened.Load(csv, TerrainMap.MapType.CSV, False))
             opened.Save(Path.Combine(folder, "fromcsv.dat"), TerrainMap.MapType.Dat, False, False)
-            Assert.Equal(Level.Heights(Island()), Level.Heights(Path.Combine(folder, "fromcsv.dat")))
+            Assert.Equal(Level.Heights(source), Level.Heights(Path.Combine(folder, "fromcsv.dat")))
         End Sub
 
         ' The calls that Tools > Mass Generate makes: Levels -> Bitmaps, then Bitmaps -> Levels.
@@ -59,12 +57,13 @@ Namespace Global.Populous_Terrain_Converter
         Public Sub MassGenerateTurnsALevelIntoABitmapAndBack()
             Dim bmp = Path.Combine(folder, "levl0001.bmp")
             Dim back = Path.Combine(folder, "back.dat")
-            Assert.True(m.Load(Island(), TerrainMap.MapType.Dat, True))
+            Dim source = Island()
+            Assert.True(m.Load(source, TerrainMap.MapType.Dat, True))
             m.GenerateColorMap(Nothing, True).Save(bmp)
 
             Assert.True(m.Load(bmp, TerrainMap.MapType.BITMAP, True))
             m.Save(back, TerrainMap.MapType.Dat, True, False)
-            Assert.Equal(Level.Heights(Island()), Level.Heights(back))
+            Assert.Equal(Level.Heights(source), Level.Heights(back))
         End Sub
 
         <Fact>
