@@ -30,7 +30,7 @@ Namespace Global.Populous_Image_2_DAT
         <Fact>
         Public Sub CsvSavedIsOpenedAgain()
             Dim csv = Path.Combine(folder, "levl0001.csv")
-            Dim source = Island()
+            Dim source = Level.Write(Path.Combine(folder, "ramp.dat"), AddressOf Level.Ramp)
             m.Load(source, TerrainMap.MapType.DAT)
             m.Save(csv, TerrainMap.MapType.CSV)
 

@@ -39,6 +39,13 @@ Module Level
         Assert.All(File.ReadAllBytes(existing).Skip(32768), Sub(b) Assert.Equal(7, b))
     End Sub
 
+    ''' <summary>
+    ''' A different height in every cell, (0, 0) included.
+    ''' </summary>
+    Function Ramp(x As Integer, y As Integer) As Integer
+        Return 128 * x + y + 1
+    End Function
+
     Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     End Function

@@ -42,7 +42,7 @@ Namespace Global.Populous_Terrain_Converter
         <Fact>
         Public Sub CsvSavedIsOpenedAgain()
             Dim csv = Path.Combine(folder, "levl0001.csv")
-            Dim source = Island()
+            Dim source = Level.Write(Path.Combine(folder, "ramp.dat"), AddressOf Level.Ramp)
             m.Load(source, TerrainMap.MapType.Dat, False)
             Assert.True(m.Save(csv, TerrainMap.MapType.CSV, False, False))
 

@@ -59,7 +59,7 @@ Public Class TerrainMap
 
     Sub New(SelectedSize As Size)
         MapSize = SelectedSize
-        ReDim heights(MapSize.Width * MapSize.Height)
+        ReDim heights(MapSize.Width * MapSize.Height - 1)
     End Sub
 
     Public Function StadicWater(Optional img As Bitmap = Nothing, Optional ignore_errors As Boolean = False) As Bitmap
@@ -188,14 +188,14 @@ Public Class TerrainMap
                 ' The text is split on CR and the LF is removed from each piece, so CRLF line
                 ' endings also parse.
                 Dim lines = My.Computer.FileSystem.ReadAllText(filepath).Split(ControlChars.Cr)
-                ' This reads a header plus 16384 rows. Line l goes to heights(l), so the skipped
-                ' header leaves heights(0) unchanged.
+                ' This reads a header plus 16384 rows. Line l goes to heights(l - 1), the order
+                ' in which Save writes them.
                 For l = 0 To 16384
                     Dim line = lines(l).Replace(vbLf, Nothing)
                     If Not line = "X,Y,Z" Then
-                        heights(l).X = line.Split(",")(0)
-                        heights(l).Y = line.Split(",")(1)
-                        heights(l).Z = line.Split(",")(2)
+                        heights(l - 1).X = line.Split(",")(0)
+                        heights(l - 1).Y = line.Split(",")(1)
+                        heights(l - 1).Z = line.Split(",")(2)
                     End If
                 Next
             ElseIf filetypep = MapType.BITMAP Then

@@ -41,7 +41,7 @@ Public Class TerrainMap
 
     Sub New(SelectedSize As Size)
         MapSize = SelectedSize
-        ReDim heights(MapSize.Width * MapSize.Height)
+        ReDim heights(MapSize.Width * MapSize.Height - 1)
     End Sub
 
     ''' <summary>
@@ -162,17 +162,17 @@ Public Class TerrainMap
             Dim line As String
 
             Dim i As Integer = 0
-            ' Index 0 to &H4000 covers 16385 lines: the header plus 16384 points. The header still
-            ' takes index 0, so file line n fills heights(n).
+            ' Index 0 to &H4000 covers 16385 lines: the header plus 16384 points. The header takes
+            ' index 0, so file line n fills heights(n - 1).
             Do Until i > &H4000
                 ' Split uses only the first character of vbCrLf, so each line after the first
                 ' still starts with a line feed, which is removed here.
                 line = (lines(i).Replace(vbLf, Nothing))
 
                 If line <> "X,Y,Z" Then
-                    heights(i).X = CInt(line.Split(",")(0))
-                    heights(i).Y = CInt(line.Split(",")(1))
-                    heights(i).Z = CShort(line.Split(",")(2))
+                    heights(i - 1).X = CInt(line.Split(",")(0))
+                    heights(i - 1).Y = CInt(line.Split(",")(1))
+                    heights(i - 1).Z = CShort(line.Split(",")(2))
                 End If
                 i += 1
             Loop
