@@ -11,10 +11,10 @@ Module Level
     End Function
 
     ''' <summary>
-    ''' The island with a peak of 2000 at (100, 100), too high for a bitmap to hold.
+    ''' The island with a peak of 1021 at (100, 100), too high for a bitmap to hold.
     ''' </summary>
     Function Peak(x As Integer, y As Integer) As Integer
-        If x = 100 And y = 100 Then Return 2000
+        If x = 100 And y = 100 Then Return 1021
         Return Island(x, y)
     End Function
 

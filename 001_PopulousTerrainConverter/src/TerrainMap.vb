@@ -101,9 +101,9 @@ Public Class TerrainMap
             For Each p As Points In heights
                 ' Points at height 0 or below keep the water colour of the underlying bitmap.
                 If p.Z > 0 Then
-                    ' Heights of 1024 and above would push green below zero, so they are all drawn
-                    ' as green 1.
-                    If p.Z \ 4 > 255 Then
+                    ' Heights of 1020 and above would push green to zero or below, so they are all
+                    ' drawn as green 1.
+                    If p.Z \ 4 >= 255 Then
                         retB.SetPixel(p.X, p.Y, Color.FromArgb(0, 1, 0))
                     Else
                         ' Height 400 gives 400 \ 4 = 100, so green is 155. Higher ground is
@@ -136,7 +136,7 @@ Public Class TerrainMap
                         heights(counter).Z = 0
                     Else
                         If bitmap.GetPixel(i, c).G > 0 Then
-                            ' Green 1 is the marker GenerateColorMap uses for heights of 1024 or
+                            ' Green 1 is the marker GenerateColorMap uses for heights of 1020 or
                             ' more. It reads back as 4080 / 4 = 1020, so the original height is
                             ' not restored.
                             If bitmap.GetPixel(i, c).G = 1 Then

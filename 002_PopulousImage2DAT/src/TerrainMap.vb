@@ -75,7 +75,7 @@ Public Class TerrainMap
 
     ''' <summary>
     ''' Water is random blue with no green. Land (Z above 0) is green 255 - Z \ 4, so Z = 400 gives
-    ''' 155, and Z of 1024 or more gives green 1. LoadBitMap2Level reads this encoding back, so
+    ''' 155, and Z of 1020 or more gives green 1. LoadBitMap2Level reads this encoding back, so
     ''' change both together.
     ''' </summary>
     Public Function GenerateColorMap() As Bitmap
@@ -91,7 +91,7 @@ Public Class TerrainMap
 
         For Each pointx In heights
             If pointx.Z > 0 Then
-                If pointx.Z \ 4 > 255 Then
+                If pointx.Z \ 4 >= 255 Then
                     ColorMap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(0, 1, 0))
                 Else
                     ColorMap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(0, 255 - pointx.Z \ 4, 0))
