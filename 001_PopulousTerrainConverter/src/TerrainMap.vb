@@ -87,7 +87,7 @@ Public Class TerrainMap
 
     Public Function GenerateColorMap(Optional img As Bitmap = Nothing, Optional ignore_errors As Boolean = False) As Bitmap
         Try
-            Dim retB As New Bitmap(MapSize.Width, MapSize.Width)
+            Dim retB As New Bitmap(MapSize.Width, MapSize.Height)
             Dim r As New FastRandom.FastRandom
             If IsNothing(img) Then
                 For i = 0 To MapSize.Width - 1
@@ -164,26 +164,26 @@ Public Class TerrainMap
     Public Function Load(filepath As String, filetypep As MapType, Optional ignore_errors As Boolean = False)
         Try
             If filetypep = MapType.Dat Then
-                Dim reader As BinaryReader = New BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
-                Dim counter As Integer = 0
-                ' Points are stored with the outer loop index as X and the inner as Y. Save and
-                ' LoadBitMap2Level use the same order.
-                For i = 0 To MapSize.Height - 1
-                    For c = 0 To MapSize.Width - 1
-                        ' A stored value above 32767 does not fit a Short, so it throws. The error
-                        ' is caught below and Load returns False.
-                        Dim h As Short = reader.ReadUInt16
-                        ' The first entry keeps ID 0, and later entries get counter + 1.
-                        If counter > 0 Then
-                            heights(counter).ID = counter + 1
-                        End If
-                        heights(counter).X = i
-                        heights(counter).Y = c
-                        heights(counter).Z = h
-                        counter += 1
+                Using reader As BinaryReader = New BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
+                    Dim counter As Integer = 0
+                    ' Points are stored with the outer loop index as X and the inner as Y. Save and
+                    ' LoadBitMap2Level use the same order.
+                    For i = 0 To MapSize.Height - 1
+                        For c = 0 To MapSize.Width - 1
+                            ' A stored value above 32767 does not fit a Short, so it throws. The
+                            ' error is caught below and Load returns False.
+                            Dim h As Short = reader.ReadUInt16
+                            ' The first entry keeps ID 0, and later entries get counter + 1.
+                            If counter > 0 Then
+                                heights(counter).ID = counter + 1
+                            End If
+                            heights(counter).X = i
+                            heights(counter).Y = c
+                            heights(counter).Z = h
+                            counter += 1
+                        Next
                     Next
-                Next
-                reader.Close()
+                End Using
             ElseIf filetypep = MapType.CSV Then
                 ' The text is split on CR and the LF is removed from each piece, so CRLF line
                 ' endings also parse.
@@ -199,7 +199,9 @@ Public Class TerrainMap
                     End If
                 Next
             ElseIf filetypep = MapType.BITMAP Then
-                LoadBitMap2Level(New Bitmap(filepath))
+                Using bmp As New Bitmap(filepath)
+                    LoadBitMap2Level(bmp)
+                End Using
             End If
             Return True
         Catch ex As Exception
@@ -221,43 +223,43 @@ Public Class TerrainMap
                     StadicDat = False
                     IO.File.Create(filepath).Dispose()
                 End If
-                Dim writer As BinaryWriter = New BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
-                For i = 0 To MapSize.Width - 1
-                    For c = 0 To MapSize.Height - 1
-                        ' Only the first point whose X and Y match is written for each cell.
-                        For p As Integer = 0 To heights.Length
-                            If heights(p).X = i And heights(p).Y = c Then
-                                writer.Write(heights(p).Z)
-                                Exit For
-                            End If
+                Using writer As BinaryWriter = New BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
+                    For i = 0 To MapSize.Width - 1
+                        For c = 0 To MapSize.Height - 1
+                            ' Only the first point whose X and Y match is written for each cell.
+                            For p As Integer = 0 To heights.Length - 1
+                                If heights(p).X = i And heights(p).Y = c Then
+                                    writer.Write(heights(p).Z)
+                                    Exit For
+                                End If
+                            Next
                         Next
                     Next
-                Next
-                ' Every loop writes zero bytes, so the file is zero-filled up to position 192136
-                ' and then gets one more byte. With deleteobjects this also clears whatever
-                ' follows the heights in an existing file.
-                If Not StadicDat Or deleteobjects Then
-                    While writer.BaseStream.Position <= 65535
+                    ' Every loop writes zero bytes, so the file is zero-filled up to position 192136
+                    ' and then gets one more byte. With deleteobjects this also clears whatever
+                    ' follows the heights in an existing file.
+                    If Not StadicDat Or deleteobjects Then
+                        While writer.BaseStream.Position <= 65535
+                            writer.Write(CByte(0))
+                        End While
+                        While writer.BaseStream.Position < 81919
+                            writer.Write(CByte(0))
+                        End While
+                        While writer.BaseStream.Position < 81983
+                            writer.Write(CByte(0))
+                        End While
+                        While writer.BaseStream.Position < 81986
+                            writer.Write(CByte(0))
+                        End While
+                        While writer.BaseStream.Position < 191986
+                            writer.Write(CByte(0))
+                        End While
+                        While writer.BaseStream.Position < 192136
+                            writer.Write(CByte(0))
+                        End While
                         writer.Write(CByte(0))
-                    End While
-                    While writer.BaseStream.Position < 81919
-                        writer.Write(CByte(0))
-                    End While
-                    While writer.BaseStream.Position < 81983
-                        writer.Write(CByte(0))
-                    End While
-                    While writer.BaseStream.Position < 81986
-                        writer.Write(CByte(0))
-                    End While
-                    While writer.BaseStream.Position < 191986
-                        writer.Write(CByte(0))
-                    End While
-                    While writer.BaseStream.Position < 192136
-                        writer.Write(CByte(0))
-                    End While
-                    writer.Write(CByte(0))
-                End If
-                writer.Close()
+                    End If
+                End Using
             ElseIf filetypep = MapType.CSV Then
                 Dim data = Nothing
                 data += "X,Y,Z" & vbCrLf

@@ -139,21 +139,21 @@ Public Class TerrainMap
         If filetypep = MapType.DAT Then
             ' Reads 128 * 128 16-bit heights (32768 bytes) in the same x-outer order that Save
             ' writes. The rest of the file is not read.
-            Dim fsx = New IO.BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
-            Dim x, y, pos As Integer
-            Dim z As Short
-            pos = 0
-            For x = 0 To MapSize.Height - 1
-                For y = 0 To MapSize.Width - 1
-                    z = fsx.ReadUInt16
-                    If pos > 0 Then heights(pos).ID = pos + 1
-                    heights(pos).X = x
-                    heights(pos).Y = y
-                    heights(pos).Z = z
-                    pos += 1
+            Using fsx = New IO.BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
+                Dim x, y, pos As Integer
+                Dim z As Short
+                pos = 0
+                For x = 0 To MapSize.Height - 1
+                    For y = 0 To MapSize.Width - 1
+                        z = fsx.ReadUInt16
+                        If pos > 0 Then heights(pos).ID = pos + 1
+                        heights(pos).X = x
+                        heights(pos).Y = y
+                        heights(pos).Z = z
+                        pos += 1
+                    Next
                 Next
-            Next
-            fsx.Close()
+            End Using
         ElseIf filetypep = MapType.CSV Then
 
 
@@ -178,8 +178,9 @@ Public Class TerrainMap
             Loop
 
         ElseIf filetypep = MapType.BITMAP Then
-            Dim mybmp As New Bitmap(filepath)
-            LoadBitMap2Level(mybmp)
+            Using mybmp As New Bitmap(filepath)
+                LoadBitMap2Level(mybmp)
+            End Using
         End If
     End Sub
 
@@ -190,50 +191,50 @@ Public Class TerrainMap
             Dim StadicDat As Boolean = My.Computer.FileSystem.FileExists(filepath)
             If StadicDat = False Then IO.File.Create(filepath).Dispose()
 
-            Dim fsx As New IO.BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
+            Using fsx As New IO.BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
 
-            Dim cX As Integer, cY As Integer, ex As Integer
-            For cX = 0 To MapSize.Width - 1
-                For cY = 0 To MapSize.Height - 1
-                    ' Each cell is matched by its X and Y, not by array position, so the points
-                    ' need not be in order.
-                    For ex = 0 To heights.Length
-                        If heights(ex).X = cX And heights(ex).Y = cY Then
-                            fsx.Write(heights(ex).Z)
-                            Exit For
-                        End If
+                Dim cX As Integer, cY As Integer, ex As Integer
+                For cX = 0 To MapSize.Width - 1
+                    For cY = 0 To MapSize.Height - 1
+                        ' Each cell is matched by its X and Y, not by array position, so the points
+                        ' need not be in order.
+                        For ex = 0 To heights.Length - 1
+                            If heights(ex).X = cX And heights(ex).Y = cY Then
+                                fsx.Write(heights(ex).Z)
+                                Exit For
+                            End If
+                        Next
+
                     Next
-
                 Next
-            Next
 
-            If StadicDat = False Then
-                Do Until fsx.BaseStream.Position >= &HFFFF
-                    fsx.Write(CInt(0))
-                Loop
+                If StadicDat = False Then
+                    Do Until fsx.BaseStream.Position >= &HFFFF
+                        fsx.Write(CInt(0))
+                    Loop
 
-                Do Until fsx.BaseStream.Position >= &H1403F
-                    fsx.Write(CInt(0))
-                Loop
+                    Do Until fsx.BaseStream.Position >= &H1403F
+                        fsx.Write(CInt(0))
+                    Loop
 
-                Do Until fsx.BaseStream.Position >= &H13FFF
-                    fsx.Write(CInt(0))
-                Loop
+                    Do Until fsx.BaseStream.Position >= &H13FFF
+                        fsx.Write(CInt(0))
+                    Loop
 
-                Do Until fsx.BaseStream.Position >= &H14042
-                    fsx.Write(CInt(0))
-                Loop
+                    Do Until fsx.BaseStream.Position >= &H14042
+                        fsx.Write(CInt(0))
+                    Loop
 
-                Do Until fsx.BaseStream.Position >= &H2EDF2
-                    fsx.Write(CInt(0))
-                Loop
+                    Do Until fsx.BaseStream.Position >= &H2EDF2
+                        fsx.Write(CInt(0))
+                    Loop
 
-                Do Until fsx.BaseStream.Position >= &H2EE88
-                    fsx.Write(CInt(0))
-                Loop
-            End If
+                    Do Until fsx.BaseStream.Position >= &H2EE88
+                        fsx.Write(CInt(0))
+                    Loop
+                End If
 
-            fsx.Close()
+            End Using
         ElseIf filetypep = MapType.CSV Then
 
 
