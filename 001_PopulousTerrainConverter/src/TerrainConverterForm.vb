@@ -141,7 +141,6 @@ Public Class TerrainConverterForm
                     MsgBox("Please Select a Export Folder.")
                 End If
 
-                Dim RootFolder As Environment.SpecialFolder
                 Dim p As New FolderBrowserDialog
                 p.ShowNewFolderButton = True
 
@@ -151,7 +150,6 @@ Public Class TerrainConverterForm
                     Else
                         str_outpath = p.SelectedPath
                     End If
-                    RootFolder = p.RootFolder
                 Else
                     Exit Sub
                 End If
@@ -195,7 +193,6 @@ Public Class TerrainConverterForm
                     MsgBox("Please Select a Export Folder.")
                 End If
 
-                Dim RootFolder As Environment.SpecialFolder
                 Dim p As New FolderBrowserDialog
                 p.ShowNewFolderButton = True
 
@@ -205,7 +202,6 @@ Public Class TerrainConverterForm
                     Else
                         str_outpath = p.SelectedPath
                     End If
-                    RootFolder = p.RootFolder
                 Else
                     Exit Sub
                 End If

@@ -1,8 +1,4 @@
 Imports System.IO
-Imports System.IO.File
-Imports System.Runtime.Serialization.Formatters
-Imports System.Runtime.Serialization.Formatters.Binary
-Imports System.Windows
 Imports Populous
 Imports FastRandom
 
