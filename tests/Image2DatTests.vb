@@ -1,7 +1,7 @@
 Namespace Global.Populous_Image_2_DAT
     Public Class Image2DatTests
         Private ReadOnly folder As String = Level.NewFolder()
-        Private ReadOnly m As New TerrainMap(New Size(128 * 1, 128 * 1))
+        Private ReadOnly m As New TerrainMap(New Size(128, 128))
 
         Private Function Island() As String
             Return Level.Write(Path.Combine(folder, "levl0001.dat"), AddressOf Level.Island)
@@ -34,7 +34,7 @@ Namespace Global.Populous_Image_2_DAT
             m.Load(source, TerrainMap.MapType.DAT)
             m.Save(csv, TerrainMap.MapType.CSV)
 
-            Dim opened As New TerrainMap(New Size(128 * 1, 128 * 1))
+            Dim opened As New TerrainMap(New Size(128, 128))
             opened.Load(csv, TerrainMap.MapType.CSV)
             opened.Save(Path.Combine(folder, "fromcsv.dat"), TerrainMap.MapType.DAT)
             Assert.Equal(Level.Heights(source), Level.Heights(Path.Combine(folder, "fromcsv.dat")))
@@ -46,7 +46,7 @@ Namespace Global.Populous_Image_2_DAT
             m.Load(Level.Write(Path.Combine(folder, "peak.dat"), AddressOf Level.Peak), TerrainMap.MapType.DAT)
             m.Save(bmp, TerrainMap.MapType.BITMAP)
 
-            Dim opened As New TerrainMap(New Size(128 * 1, 128 * 1))
+            Dim opened As New TerrainMap(New Size(128, 128))
             opened.Load(bmp, TerrainMap.MapType.BITMAP)
             opened.Save(Path.Combine(folder, "frombmp.dat"), TerrainMap.MapType.DAT)
             Dim expected = Level.Write(Path.Combine(folder, "expected.dat"), Function(x, y) If(x = 100 And y = 100, 1020, Level.Island(x, y)))

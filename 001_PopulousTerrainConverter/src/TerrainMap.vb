@@ -133,10 +133,9 @@ Public Class TerrainMap
                     Else
                         If bitmap.GetPixel(i, c).G > 0 Then
                             ' Green 1 is the marker GenerateColorMap uses for heights of 1020 or
-                            ' more. It reads back as 4080 / 4 = 1020, so the original height is
-                            ' not restored.
+                            ' more. It reads back as 1020, so the original height is not restored.
                             If bitmap.GetPixel(i, c).G = 1 Then
-                                heights(counter).Z = 4080 / 4
+                                heights(counter).Z = 1020
                             Else
                                 ' This reverses GenerateColorMap with the low two bits lost. For
                                 ' example, green 155 gives (255 - 155) * 4 = 400, for an original
@@ -184,9 +183,9 @@ Public Class TerrainMap
                 ' The text is split on CR and the LF is removed from each piece, so CRLF line
                 ' endings also parse.
                 Dim lines = My.Computer.FileSystem.ReadAllText(filepath).Split(ControlChars.Cr)
-                ' This reads a header plus 16384 rows. Line l goes to heights(l - 1), the order
-                ' in which Save writes them.
-                For l = 0 To 16384
+                ' This reads a header plus one row per point. Line l goes to heights(l - 1), the
+                ' order in which Save writes them.
+                For l = 0 To heights.Length
                     Dim line = lines(l).Replace(vbLf, Nothing)
                     If Not line = "X,Y,Z" Then
                         heights(l - 1).X = line.Split(",")(0)

@@ -5,7 +5,7 @@ Public Class TerrainConverterForm
     ''' One map is reused for every open and save, so a save writes whatever was loaded last.
     ''' Constructing it also sets the map size that all TerrainMap instances share.
     ''' </summary>
-    Dim m As New TerrainMap(New Size(128 * 1, 128 * 1))
+    Dim m As New TerrainMap(New Size(128, 128))
 
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpenToolStripMenuItem.Click
         Dim openFileDialog As New OpenFileDialog()

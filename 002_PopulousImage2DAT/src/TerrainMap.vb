@@ -63,10 +63,10 @@ Public Class TerrainMap
     End Function
 
     Function StadicWater() As Bitmap
-        Dim watermap As New Bitmap(128 * 1, 128 * 1)
+        Dim watermap As New Bitmap(MapSize.Width, MapSize.Height)
         Dim watercolor As New FastRandom.FastRandom
-        For x As Integer = 0 To 128 * 1 - 1
-            For y As Integer = 0 To 128 * 1 - 1
+        For x As Integer = 0 To MapSize.Width - 1
+            For y As Integer = 0 To MapSize.Height - 1
                 watermap.SetPixel(x, y, Color.FromArgb(0, 0, watercolor.Next(100, 255)))
             Next
         Next
@@ -80,10 +80,10 @@ Public Class TerrainMap
     ''' </summary>
     Public Function GenerateColorMap() As Bitmap
 
-        Dim ColorMap As New Bitmap(128 * 1, 128 * 1)
+        Dim ColorMap As New Bitmap(MapSize.Width, MapSize.Height)
         Dim watercolor As New FastRandom.FastRandom
-        For x As Integer = 0 To 128 * 1 - 1
-            For y As Integer = 0 To 128 * 1 - 1
+        For x As Integer = 0 To MapSize.Width - 1
+            For y As Integer = 0 To MapSize.Height - 1
                 ColorMap.SetPixel(x, y, Color.FromArgb(0, 0, watercolor.Next(100, 255)))
             Next
         Next
@@ -114,8 +114,8 @@ Public Class TerrainMap
 
         Dim cPlace As Integer = 0
         Dim cX As Integer, cY As Integer
-        For cX = 0 To 128 * 1 - 1
-            For cY = 0 To 128 * 1 - 1
+        For cX = 0 To MapSize.Width - 1
+            For cY = 0 To MapSize.Height - 1
                 heights(cPlace).X = cX
                 heights(cPlace).Y = cY
                 If bitmap.GetPixel(cX, cY).B > 0 Then
@@ -162,9 +162,9 @@ Public Class TerrainMap
             Dim line As String
 
             Dim i As Integer = 0
-            ' Index 0 to &H4000 covers 16385 lines: the header plus 16384 points. The header takes
-            ' index 0, so file line n fills heights(n - 1).
-            Do Until i > &H4000
+            ' Index 0 to heights.Length covers the header plus one line per point. The header
+            ' takes index 0, so file line n fills heights(n - 1).
+            Do Until i > heights.Length
                 ' Split uses only the first character of vbCrLf, so each line after the first
                 ' still starts with a line feed, which is removed here.
                 line = (lines(i).Replace(vbLf, Nothing))
