@@ -124,7 +124,7 @@ Public Class TerrainMap
                     If bitmap.GetPixel(cX, cY).G = 1 Then
                         heights(cPlace).Z = 1020
                     Else
-                        heights(cPlace).Z = CShort((255 - bitmap.GetPixel(cX, cY).G) * 4)
+                        heights(cPlace).Z = (255 - bitmap.GetPixel(cX, cY).G) * 4
                     End If
                 Else
                     heights(cPlace).Z = 0
@@ -157,8 +157,7 @@ Public Class TerrainMap
         ElseIf filetypep = MapType.CSV Then
 
 
-            Dim contents As String = My.Computer.FileSystem.ReadAllText(filepath)
-            Dim lines As String() = contents.Split(vbCrLf)
+            Dim lines As String() = My.Computer.FileSystem.ReadAllText(filepath).Split(vbCrLf)
             Dim line As String
 
             Dim i As Integer = 0
@@ -167,12 +166,12 @@ Public Class TerrainMap
             Do Until i > heights.Length
                 ' Split uses only the first character of vbCrLf, so each line after the first
                 ' still starts with a line feed, which is removed here.
-                line = (lines(i).Replace(vbLf, Nothing))
+                line = lines(i).Replace(vbLf, Nothing)
 
                 If line <> "X,Y,Z" Then
-                    heights(i - 1).X = CInt(line.Split(",")(0))
-                    heights(i - 1).Y = CInt(line.Split(",")(1))
-                    heights(i - 1).Z = CShort(line.Split(",")(2))
+                    heights(i - 1).X = line.Split(",")(0)
+                    heights(i - 1).Y = line.Split(",")(1)
+                    heights(i - 1).Z = line.Split(",")(2)
                 End If
                 i += 1
             Loop
