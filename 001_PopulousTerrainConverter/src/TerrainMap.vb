@@ -210,12 +210,12 @@ Public Class TerrainMap
     Public Function Save(filepath As String, filetypep As MapType, Optional ignore_errors As Boolean = False, Optional deleteobjects As Boolean = False)
         Try
             If filetypep = MapType.Dat Then
-                Dim StadicDat As Boolean = True
+                Dim DatExisted As Boolean = True
                 ' An existing file is opened without truncating, so only the height bytes are
                 ' overwritten and everything after them is kept. A new file gets the zero fill
                 ' below.
                 If Not My.Computer.FileSystem.FileExists(filepath) Then
-                    StadicDat = False
+                    DatExisted = False
                     IO.File.Create(filepath).Dispose()
                 End If
                 Using writer As BinaryWriter = New BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
@@ -233,7 +233,7 @@ Public Class TerrainMap
                     ' Every loop writes zero bytes, so the file is zero-filled up to position 192136
                     ' and then gets one more byte. With deleteobjects this also clears whatever
                     ' follows the heights in an existing file.
-                    If Not StadicDat Or deleteobjects Then
+                    If Not DatExisted Or deleteobjects Then
                         While writer.BaseStream.Position <= 65535
                             writer.Write(CByte(0))
                         End While

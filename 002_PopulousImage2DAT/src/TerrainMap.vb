@@ -51,11 +51,11 @@ Public Class TerrainMap
 
         Dim HeightMapBitmap As New Bitmap(MapSize.Width, MapSize.Height)
 
-        For Each pointx In heights
-            If pointx.Z / 4 > 255 Then
-                HeightMapBitmap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(255, 255, 255))
+        For Each point In heights
+            If point.Z / 4 > 255 Then
+                HeightMapBitmap.SetPixel(point.X, point.Y, Color.FromArgb(255, 255, 255))
             Else
-                HeightMapBitmap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(pointx.Z / 4, pointx.Z / 4, pointx.Z / 4))
+                HeightMapBitmap.SetPixel(point.X, point.Y, Color.FromArgb(point.Z / 4, point.Z / 4, point.Z / 4))
             End If
         Next
 
@@ -89,12 +89,12 @@ Public Class TerrainMap
         Next
 
 
-        For Each pointx In heights
-            If pointx.Z > 0 Then
-                If pointx.Z \ 4 >= 255 Then
-                    ColorMap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(0, 1, 0))
+        For Each point In heights
+            If point.Z > 0 Then
+                If point.Z \ 4 >= 255 Then
+                    ColorMap.SetPixel(point.X, point.Y, Color.FromArgb(0, 1, 0))
                 Else
-                    ColorMap.SetPixel(pointx.X, pointx.Y, Color.FromArgb(0, 255 - pointx.Z \ 4, 0))
+                    ColorMap.SetPixel(point.X, point.Y, Color.FromArgb(0, 255 - point.Z \ 4, 0))
                 End If
             End If
         Next
@@ -139,13 +139,13 @@ Public Class TerrainMap
         If filetypep = MapType.DAT Then
             ' Reads 128 * 128 16-bit heights (32768 bytes) in the same x-outer order that Save
             ' writes. The rest of the file is not read.
-            Using fsx = New IO.BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
+            Using reader = New IO.BinaryReader(IO.File.Open(filepath, IO.FileMode.Open))
                 Dim x, y, pos As Integer
                 Dim z As Short
                 pos = 0
                 For x = 0 To MapSize.Height - 1
                     For y = 0 To MapSize.Width - 1
-                        z = fsx.ReadUInt16
+                        z = reader.ReadUInt16
                         If pos > 0 Then heights(pos).ID = pos + 1
                         heights(pos).X = x
                         heights(pos).Y = y
@@ -177,8 +177,8 @@ Public Class TerrainMap
             Loop
 
         ElseIf filetypep = MapType.BITMAP Then
-            Using mybmp As New Bitmap(filepath)
-                LoadBitMap2Level(mybmp)
+            Using bmp As New Bitmap(filepath)
+                LoadBitMap2Level(bmp)
             End Using
         End If
     End Sub
@@ -187,19 +187,19 @@ Public Class TerrainMap
         If filetypep = MapType.DAT Then
             ' FileMode.Open needs an existing file and does not truncate it, so an existing level
             ' keeps its bytes past the height data.
-            Dim StadicDat As Boolean = My.Computer.FileSystem.FileExists(filepath)
-            If StadicDat = False Then IO.File.Create(filepath).Dispose()
+            Dim DatExisted As Boolean = My.Computer.FileSystem.FileExists(filepath)
+            If DatExisted = False Then IO.File.Create(filepath).Dispose()
 
-            Using fsx As New IO.BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
+            Using writer As New IO.BinaryWriter(IO.File.Open(filepath, IO.FileMode.Open))
 
-                Dim cX As Integer, cY As Integer, ex As Integer
+                Dim cX As Integer, cY As Integer, p As Integer
                 For cX = 0 To MapSize.Width - 1
                     For cY = 0 To MapSize.Height - 1
                         ' Each cell is matched by its X and Y, not by array position, so the points
                         ' need not be in order.
-                        For ex = 0 To heights.Length - 1
-                            If heights(ex).X = cX And heights(ex).Y = cY Then
-                                fsx.Write(heights(ex).Z)
+                        For p = 0 To heights.Length - 1
+                            If heights(p).X = cX And heights(p).Y = cY Then
+                                writer.Write(heights(p).Z)
                                 Exit For
                             End If
                         Next
@@ -207,29 +207,29 @@ Public Class TerrainMap
                     Next
                 Next
 
-                If StadicDat = False Then
-                    Do Until fsx.BaseStream.Position >= &HFFFF
-                        fsx.Write(CInt(0))
+                If DatExisted = False Then
+                    Do Until writer.BaseStream.Position >= &HFFFF
+                        writer.Write(CInt(0))
                     Loop
 
-                    Do Until fsx.BaseStream.Position >= &H1403F
-                        fsx.Write(CInt(0))
+                    Do Until writer.BaseStream.Position >= &H1403F
+                        writer.Write(CInt(0))
                     Loop
 
-                    Do Until fsx.BaseStream.Position >= &H13FFF
-                        fsx.Write(CInt(0))
+                    Do Until writer.BaseStream.Position >= &H13FFF
+                        writer.Write(CInt(0))
                     Loop
 
-                    Do Until fsx.BaseStream.Position >= &H14042
-                        fsx.Write(CInt(0))
+                    Do Until writer.BaseStream.Position >= &H14042
+                        writer.Write(CInt(0))
                     Loop
 
-                    Do Until fsx.BaseStream.Position >= &H2EDF2
-                        fsx.Write(CInt(0))
+                    Do Until writer.BaseStream.Position >= &H2EDF2
+                        writer.Write(CInt(0))
                     Loop
 
-                    Do Until fsx.BaseStream.Position >= &H2EE88
-                        fsx.Write(CInt(0))
+                    Do Until writer.BaseStream.Position >= &H2EE88
+                        writer.Write(CInt(0))
                     Loop
                 End If
 
@@ -237,14 +237,14 @@ Public Class TerrainMap
         ElseIf filetypep = MapType.CSV Then
 
 
-            Dim line As Object = Nothing
-            line += "X,Y,Z" & vbCrLf
+            Dim data As Object = Nothing
+            data += "X,Y,Z" & vbCrLf
             ' Writes the header, then one X,Y,Z line per point in array order, the same layout
             ' Load parses.
-            For Each poin In heights
-                line += CStr(poin.X) + "," + CStr(poin.Y) + "," + CStr(poin.Z) + vbCrLf
+            For Each point In heights
+                data += CStr(point.X) + "," + CStr(point.Y) + "," + CStr(point.Z) + vbCrLf
             Next
-            My.Computer.FileSystem.WriteAllText(filepath, line, False)
+            My.Computer.FileSystem.WriteAllText(filepath, data, False)
 
         ElseIf filetypep = MapType.BITMAP Then
             GenerateColorMap.Save(filepath)
